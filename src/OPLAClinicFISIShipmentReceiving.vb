@@ -365,7 +365,7 @@ Public Class OPLAClinicFISIShipmentReceiving
     End Sub
 
     Private Sub bsStockShipment_ListChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ListChangedEventArgs) Handles bsStockShipment.ListChanged
-        If Not _presenter Is Nothing AndAlso bsStockShipment.Count > 0 Then
+        If Not _presenter Is Nothing AndAlso bsStockShipment.Position >= 0 Then
             Dim shipment As cFIStockStateShipment = DirectCast(bsStockShipment.Current, cFIStockStateShipment)
             ' Only changed shipments update the updater and revalidate; while a shipment is
             ' invalid, navigation and the filter buttons stay disabled so the user cannot leave

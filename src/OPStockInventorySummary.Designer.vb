@@ -174,7 +174,7 @@ Partial Class OPStockInventorySummary
         'bsThreshold
         '
         Me.bsThreshold.DataMember = "cFilterThresholdList"
-        Me.bsThreshold.DataSource = GetType(TALMEBEX.LAClinicFIStockInventory.[Interface].BusinessEntities.cLAClinicFIStockDatasetEntity)
+        Me.bsThreshold.DataSource = New TALMEBEX.LAClinicFIStockInventory.[Interface].BusinessEntities.cLAClinicFIStockDatasetEntity
         '
         'lblShippedLastYearValue
         '
@@ -201,7 +201,7 @@ Partial Class OPStockInventorySummary
         'txtReplenishThreshold
         '
         Me.extBase.SetCanBeNegative(Me.txtReplenishThreshold, False)
-        Me.txtReplenishThreshold.DataBindings.Add(New TALMEBEX.Infrastructure.Control.WicBinding("Text", Me.bsThreshold, "ReplThreshold", True, System.Windows.Forms.DataSourceUpdateMode.OnValidation, Nothing, "#,##0"))
+        Me.txtReplenishThreshold.DataBindings.Add(New TALMEBEX.Infrastructure.Control.WicBinding("Text", Me.bsThreshold, "ReplenishmentQty", True, System.Windows.Forms.DataSourceUpdateMode.OnValidation, Nothing, "#,##0"))
         Me.extBase.SetIntegerLength(Me.txtReplenishThreshold, CType(0, Byte))
         Me.txtReplenishThreshold.Location = New System.Drawing.Point(314, 121)
         Me.txtReplenishThreshold.MaxLength = 8
@@ -302,7 +302,7 @@ Partial Class OPStockInventorySummary
         '
         Me.colAdjDate.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.None
         Me.colAdjDate.CustomFormat = "MM/dd/yyyy"
-        Me.colAdjDate.DataPropertyName = "StartDtNull"
+        Me.colAdjDate.DataPropertyName = "AdjustmentDt"
         DataGridViewCellStyle6.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
         Me.colAdjDate.DefaultCellStyle = DataGridViewCellStyle6
         Me.colAdjDate.Frozen = True
@@ -315,7 +315,7 @@ Partial Class OPStockInventorySummary
         'colAdjQuantity
         '
         Me.colAdjQuantity.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.None
-        Me.colAdjQuantity.DataPropertyName = "Quantity"
+        Me.colAdjQuantity.DataPropertyName = "AdjustmentQty"
         DataGridViewCellStyle7.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleRight
         DataGridViewCellStyle7.Format = "N0"
         DataGridViewCellStyle7.NullValue = Nothing

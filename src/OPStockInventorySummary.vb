@@ -107,7 +107,12 @@ Public Class OPStockInventorySummary
         ' The flag stays False while the data source is swapped, so EditingControlShowing does not
         ' validate during rebinding.
         _dataBind = False
+        ' Mono fails on a child BindingSource while its parent is first bound, and drops the
+        ' child's DataMember, so the child is attached again once the parent has its rows.
+        bsAdjustment.DataSource = Nothing
         bsThreshold.DataSource = _presenter.Data
+        bsAdjustment.DataMember = "cFilteredAdjustmentList"
+        bsAdjustment.DataSource = bsThreshold
         Me.NavigatorControl.DisplayMember = "LAClinicName"
         Me.NavigatorControl.ValueMember = "ID"
         Me.NavigatorControl.BindingSource = bsThreshold
@@ -296,7 +301,7 @@ Public Class OPStockInventorySummary
 
     Private ReadOnly Property currentBoundItem() As cFIStockLocalThreshold
         Get
-            Return CType(Me.bsThreshold.Current, cFIStockLocalThreshold)
+            Return If(Me.bsThreshold.Position < 0, Nothing, CType(Me.bsThreshold.Current, cFIStockLocalThreshold))
         End Get
     End Property
 
@@ -322,7 +327,7 @@ Public Class OPStockInventorySummary
     End Sub
 
     Private Sub bsAdjustment_ListChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ListChangedEventArgs) Handles bsAdjustment.ListChanged
-        If Not _presenter Is Nothing Then
+        If Not _presenter Is Nothing AndAlso bsAdjustment.Position >= 0 Then
             Dim current As cFIStockLocalAdjustment = CType(Me.bsAdjustment.Current, cFIStockLocalAdjustment)
             If Me._enableValidate AndAlso e.ListChangedType = ListChangedType.ItemChanged Then
                 ' Editing an adjustment stamps the threshold with that adjustment's modify date

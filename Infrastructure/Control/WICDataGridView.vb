@@ -1,0 +1,129 @@
+Namespace Control
+    ''' <summary>
+    ''' Grid whose rows are added and removed through two outside buttons, enabled only while the
+    ''' grid is not ReadOnly. RowEditing is the index of the row with a cell in edit (-1 for
+    ''' none); RowValid is kept for the screen.
+    ''' </summary>
+    Public Class WICDataGridView
+        Inherits DataGridView
+
+#Region " Fields "
+        Private _addRowButton As Button
+        Private _removeRowButton As Button
+        Private _rowEditing As Integer = -1
+        Private _rowValid As Boolean = True
+#End Region
+
+#Region " Properties "
+        ''' <summary>Button that adds a row; enabled only while the grid is not ReadOnly.</summary>
+        Public Property AddRowButton() As Button
+            Get
+                Return _addRowButton
+            End Get
+            Set(ByVal value As Button)
+                _addRowButton = value
+                EnableButtons()
+            End Set
+        End Property
+
+        ''' <summary>Button that removes a row; enabled only while the grid is not ReadOnly.</summary>
+        Public Property RemoveRowButton() As Button
+            Get
+                Return _removeRowButton
+            End Get
+            Set(ByVal value As Button)
+                _removeRowButton = value
+                EnableButtons()
+            End Set
+        End Property
+
+        ''' <summary>Index of the row with a cell in edit; -1 when none is.</summary>
+        Public Property RowEditing() As Integer
+            Get
+                Return _rowEditing
+            End Get
+            Set(ByVal value As Integer)
+                _rowEditing = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' The current cell. When none is current but the list has a current item, that item's
+        ''' cell in the first visible column is made current first (Mono's grid leaves none once
+        ''' an item is added to an empty list).
+        ''' </summary>
+        Public Shadows Property CurrentCell() As DataGridViewCell
+            Get
+                If MyBase.CurrentCell Is Nothing AndAlso DataSource IsNot Nothing AndAlso BindingContext IsNot Nothing Then
+                    Dim position As Integer = BindingContext(DataSource, DataMember).Position
+                    Dim column As DataGridViewColumn = Columns.Cast(Of DataGridViewColumn)().Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).FirstOrDefault()
+                    If column IsNot Nothing AndAlso position >= 0 AndAlso position < Rows.Count Then
+                        MyBase.CurrentCell = Item(column.Index, position)
+                    End If
+                End If
+                Return MyBase.CurrentCell
+            End Get
+            Set(ByVal value As DataGridViewCell)
+                MyBase.CurrentCell = value
+            End Set
+        End Property
+
+        ''' <summary>Whether the rows passed the screen's last validation.</summary>
+        Public Property RowValid() As Boolean
+            Get
+                Return _rowValid
+            End Get
+            Set(ByVal value As Boolean)
+                _rowValid = value
+            End Set
+        End Property
+#End Region
+
+        ''' <summary>
+        ''' Applies the shared grid look: rows only come and go through the two buttons, single
+        ''' border, bold column headers.
+        ''' </summary>
+        Public Sub SetGridStyle()
+            AllowUserToAddRows = False
+            AllowUserToDeleteRows = False
+            BorderStyle = BorderStyle.FixedSingle
+            EnableHeadersVisualStyles = False
+            ColumnHeadersDefaultCellStyle.Font = New Font(ColumnHeadersDefaultCellStyle.Font, FontStyle.Bold)
+            EnableButtons()
+        End Sub
+
+#Region " Overrides "
+        ''' <summary>Follows ReadOnly with the two buttons; a cell in edit leaves it on ReadOnly.</summary>
+        Protected Overrides Sub OnReadOnlyChanged(ByVal e As EventArgs)
+            If [ReadOnly] Then
+                EndEdit()
+            End If
+            MyBase.OnReadOnlyChanged(e)
+            EnableButtons()
+        End Sub
+
+        ''' <summary>No cell goes into edit while ReadOnly (Mono's grid would start one).</summary>
+        Protected Overrides Sub OnCellBeginEdit(ByVal e As DataGridViewCellCancelEventArgs)
+            e.Cancel = [ReadOnly]
+            MyBase.OnCellBeginEdit(e)
+            If Not e.Cancel Then
+                _rowEditing = e.RowIndex
+            End If
+        End Sub
+
+        Protected Overrides Sub OnCellEndEdit(ByVal e As DataGridViewCellEventArgs)
+            _rowEditing = -1
+            MyBase.OnCellEndEdit(e)
+        End Sub
+#End Region
+
+        Private Sub EnableButtons()
+            If _addRowButton IsNot Nothing Then
+                _addRowButton.Enabled = Not [ReadOnly]
+            End If
+            If _removeRowButton IsNot Nothing Then
+                _removeRowButton.Enabled = Not [ReadOnly]
+            End If
+        End Sub
+    End Class
+End Namespace

@@ -1,0 +1,23 @@
+Namespace Control
+    ''' <summary>
+    ''' The binding the screens' designers add to control DataBindings.
+    ''' </summary>
+    Public Class WicBinding
+        Inherits Binding
+
+        ''' <summary>Binds propertyName of the control to dataMember of dataSource.</summary>
+        Public Sub New(ByVal propertyName As String, ByVal dataSource As Object, ByVal dataMember As String, ByVal formattingEnabled As Boolean)
+            MyBase.New(propertyName, dataSource, dataMember, formattingEnabled)
+        End Sub
+
+        ''' <summary>Binds with the given update mode.</summary>
+        Public Sub New(ByVal propertyName As String, ByVal dataSource As Object, ByVal dataMember As String, ByVal formattingEnabled As Boolean, ByVal dataSourceUpdateMode As DataSourceUpdateMode)
+            MyBase.New(propertyName, dataSource, dataMember, formattingEnabled, dataSourceUpdateMode)
+        End Sub
+
+        ''' <summary>Binds with the given update mode, null value and format string.</summary>
+        Public Sub New(ByVal propertyName As String, ByVal dataSource As Object, ByVal dataMember As String, ByVal formattingEnabled As Boolean, ByVal dataSourceUpdateMode As DataSourceUpdateMode, ByVal nullValue As Object, ByVal formatString As String)
+            MyBase.New(propertyName, dataSource, dataMember, formattingEnabled, dataSourceUpdateMode, nullValue, formatString)
+        End Sub
+    End Class
+End Namespace

@@ -1,0 +1,24 @@
+Namespace [Interface]
+    ''' <summary>
+    ''' Event arguments carrying one value. Data is writable, so a subscriber can answer the
+    ''' publisher through it.
+    ''' </summary>
+    Public Class EventArgs(Of T)
+        Inherits System.EventArgs
+
+        Private _data As T
+
+        Public Sub New(ByVal data As T)
+            _data = data
+        End Sub
+
+        Public Property Data() As T
+            Get
+                Return _data
+            End Get
+            Set(ByVal value As T)
+                _data = value
+            End Set
+        End Property
+    End Class
+End Namespace
