@@ -118,8 +118,9 @@ Public Class OPLAClinicFISIShipmentReceiving
 
     Public Sub BindData() Implements ILAClinicFIStockInvShipment.BindData
 
-        bsStockReceipt.DataSource = _presenter.Data
+        ' The shipments leave the receipts' BindingSource first: Mono fails on a chained one.
         bsStockShipment.DataSource = _presenter.ShipmentList
+        bsStockReceipt.DataSource = _presenter.Data
 
         NavigatorControl.BindingSource = bsStockShipment
         NavigatorControl.DisplayMember = "ExpectedShipments"

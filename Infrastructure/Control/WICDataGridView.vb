@@ -1,3 +1,5 @@
+Imports System.ComponentModel
+
 Namespace Control
     ''' <summary>
     ''' Grid whose rows are added and removed through two outside buttons, enabled only while the
@@ -12,6 +14,10 @@ Namespace Control
         Private _removeRowButton As Button
         Private _rowEditing As Integer = -1
         Private _rowValid As Boolean = True
+        ''' <summary>The bound list, watched for resets.</summary>
+        Private _boundList As IBindingList
+        ''' <summary>Names of the item properties the columns were last bound to.</summary>
+        Private _boundProperties As String
 #End Region
 
 #Region " Properties "
@@ -116,6 +122,40 @@ Namespace Control
             MyBase.OnCellEndEdit(e)
         End Sub
 #End Region
+
+        ''' <summary>Binds the columns to the item properties of the new source.</summary>
+        Protected Overrides Sub OnDataSourceChanged(ByVal e As EventArgs)
+            MyBase.OnDataSourceChanged(e)
+            If _boundList IsNot Nothing Then
+                RemoveHandler _boundList.ListChanged, AddressOf BoundList_ListChanged
+            End If
+            _boundList = TryCast(DataSource, IBindingList)
+            If _boundList IsNot Nothing Then
+                AddHandler _boundList.ListChanged, AddressOf BoundList_ListChanged
+            End If
+            _boundProperties = ItemPropertyNames()
+        End Sub
+
+        ''' <summary>
+        ''' Binds the source again when a reset brings other item properties (a child list that
+        ''' had no parent item before): Mono's grid keeps its columns on the old properties.
+        ''' </summary>
+        Private Sub BoundList_ListChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs)
+            If e.ListChangedType = ListChangedType.Reset AndAlso ItemPropertyNames() <> _boundProperties Then
+                Dim source As Object = DataSource
+                DataSource = Nothing
+                DataSource = source
+            End If
+        End Sub
+
+        ''' <summary>Item property names of a typed source such as a BindingSource.</summary>
+        Private Function ItemPropertyNames() As String
+            Dim typed As ITypedList = TryCast(DataSource, ITypedList)
+            If typed Is Nothing Then
+                Return Nothing
+            End If
+            Return String.Join(",", typed.GetItemProperties(Nothing).Cast(Of PropertyDescriptor)().Select(Function(p) p.Name))
+        End Function
 
         Private Sub EnableButtons()
             If _addRowButton IsNot Nothing Then

@@ -34,6 +34,8 @@ Namespace Layout
             lblModifiedUser = New Label()
             SuspendLayout()
             FormBorderStyle = FormBorderStyle.None
+            ' Scaled by font, so the screens' 13 px labels grow to fit Mono's larger font.
+            AutoScaleMode = AutoScaleMode.Font
             ClientSize = New Size(800, 500)
             _header.SetBounds(0, 0, 800, 22)
             _header.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right

@@ -150,8 +150,17 @@ Namespace Layout
             FillCombo()
         End Sub
 
+        ''' <summary>
+        ''' Selects the current item; the position can come before the list change that the combo
+        ''' has not read yet, and then the list is read first.
+        ''' </summary>
         Private Sub BindingSource_PositionChanged(ByVal sender As Object, ByVal e As EventArgs)
-            cboNavigator.SelectedIndex = If(_bindingSource Is Nothing, -1, _bindingSource.Position)
+            Dim position As Integer = If(_bindingSource Is Nothing, -1, _bindingSource.Position)
+            If position < cboNavigator.Items.Count Then
+                cboNavigator.SelectedIndex = position
+            Else
+                FillCombo()
+            End If
         End Sub
 
         ''' <summary>Moves to the item chosen (Mono raises SelectionChangeCommitted for the mouse only).</summary>
