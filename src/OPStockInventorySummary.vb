@@ -22,6 +22,7 @@ Public Class OPStockInventorySummary
     Private _intAdjQuantity As Integer
     Private _dataBind As Boolean = False
     Private _editClicked As Boolean = False
+    Private _shownItem As cFIStockLocalThreshold
     Public Sub New()
         MyBase.New()
 
@@ -286,7 +287,9 @@ Public Class OPStockInventorySummary
         CheckAndSetCurrentOnOrder()
     End Sub
 
-    Private Sub txtCurrentOnOrder_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCurrentOnOrder.Leave
+    ' On Validated, after the binding took the text: the entities notify changes (Mono's BindingSource
+    ' watches no other way), and the reset that follows would put the old quantity back.
+    Private Sub txtCurrentOnOrder_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCurrentOnOrder.Validated
         If _enableValidate Then
             ' Clearing the quantity clears the order date, the reverse of
             ' CheckAndSetCurrentOnOrder.
@@ -341,6 +344,9 @@ Public Class OPStockInventorySummary
     End Sub
 
     Private Sub bsThreshold_PositionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles bsThreshold.PositionChanged
+        ' Mono raises PositionChanged on every list reset, also when the row stays; only a move counts.
+        If currentBoundItem Is _shownItem Then Return
+        _shownItem = currentBoundItem
         ' Edit rights are set per LA/clinic, so they are re-evaluated on every move.
         SetSecurity()
         setFocus()

@@ -14,6 +14,8 @@ Namespace Control
         Private _removeRowButton As Button
         Private _rowEditing As Integer = -1
         Private _rowValid As Boolean = True
+        ''' <summary>True while the current cell moves.</summary>
+        Private _moving As Boolean
         ''' <summary>The bound list, watched for resets.</summary>
         Private _boundList As IBindingList
         ''' <summary>Names of the item properties the columns were last bound to.</summary>
@@ -108,12 +110,45 @@ Namespace Control
             EnableButtons()
         End Sub
 
-        ''' <summary>No cell goes into edit while ReadOnly (Mono's grid would start one).</summary>
+        ''' <summary>
+        ''' No cell goes into edit while ReadOnly, nor by a mere move of the current cell while the
+        ''' grid has not the focus (Mono's grid starts one there, then commits it and takes the
+        ''' focus when the bound list is reset).
+        ''' </summary>
         Protected Overrides Sub OnCellBeginEdit(ByVal e As DataGridViewCellCancelEventArgs)
-            e.Cancel = [ReadOnly]
+            e.Cancel = [ReadOnly] OrElse (_moving AndAlso Not ContainsFocus)
             MyBase.OnCellBeginEdit(e)
             If Not e.Cancel Then
                 _rowEditing = e.RowIndex
+            End If
+        End Sub
+
+        Protected Overrides Function SetCurrentCellAddressCore(ByVal columnIndex As Integer, ByVal rowIndex As Integer, ByVal setAnchorCellAddress As Boolean, ByVal validateCurrentCell As Boolean, ByVal throughMouseClick As Boolean) As Boolean
+            _moving = True
+            Try
+                Return MyBase.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
+            Finally
+                _moving = False
+            End Try
+        End Function
+
+        ''' <summary>Leaving the grid ends the edit, as .NET's grid does (Mono's keeps it).</summary>
+        Protected Overrides Sub OnLeave(ByVal e As EventArgs)
+            If IsCurrentCellInEditMode Then
+                EndEdit(DataGridViewDataErrorContexts.LeaveControl)
+            End If
+            MyBase.OnLeave(e)
+        End Sub
+
+        ''' <summary>
+        ''' A value committed from a cell in edit is reported once the edit has ended: Mono's grid
+        ''' commits again, without end, when a handler resets the bound list meanwhile.
+        ''' </summary>
+        Protected Overrides Sub OnCellValueChanged(ByVal e As DataGridViewCellEventArgs)
+            If IsCurrentCellInEditMode Then
+                BeginInvoke(New MethodInvoker(Sub() MyBase.OnCellValueChanged(e)))
+            Else
+                MyBase.OnCellValueChanged(e)
             End If
         End Sub
 
@@ -138,10 +173,13 @@ Namespace Control
 
         ''' <summary>
         ''' Binds the source again when a reset brings other item properties (a child list that
-        ''' had no parent item before): Mono's grid keeps its columns on the old properties.
+        ''' had no parent item before): Mono's grid keeps its columns on the old properties. An
+        ''' added item becomes current, as .NET's BindingSource.AddNew makes it and Mono's does not.
         ''' </summary>
         Private Sub BoundList_ListChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs)
-            If e.ListChangedType = ListChangedType.Reset AndAlso ItemPropertyNames() <> _boundProperties Then
+            If e.ListChangedType = ListChangedType.ItemAdded AndAlso BindingContext IsNot Nothing Then
+                BindingContext(DataSource, DataMember).Position = e.NewIndex
+            ElseIf e.ListChangedType = ListChangedType.Reset AndAlso ItemPropertyNames() <> _boundProperties Then
                 Dim source As Object = DataSource
                 DataSource = Nothing
                 DataSource = source

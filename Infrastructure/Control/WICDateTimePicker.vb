@@ -36,10 +36,15 @@ Namespace Control
         Private _suppressValidation As Boolean
         Private _useUTC As Boolean
         Private _usingShortDate As Boolean
+        Private _clicking As Boolean
+        Private _droppedDown As Boolean
 
+        Private Const WM_SETFOCUS As Integer = &H7
+        Private Const WM_KILLFOCUS As Integer = &H8
         Private Const WM_KEYDOWN As Integer = &H100
         Private Const WM_CHAR As Integer = &H102
         Private Const WM_LBUTTONDOWN As Integer = &H201
+        Private Const WM_LBUTTONUP As Integer = &H202
         Private Const WM_LBUTTONDBLCLK As Integer = &H203
         Private Const WM_MOUSEWHEEL As Integer = &H20A
 #End Region
@@ -184,6 +189,8 @@ Namespace Control
                 ' An empty picker opens its calendar on today.
                 MyBase.Value = If(_isEmpty, Date.Today, value.Value)
                 MyBase.CustomFormat = If(_isEmpty, " ", _customFormat)
+                ' Mono repaints a new format only when the value changes too.
+                Invalidate()
             Finally
                 _settingValue = False
             End Try
@@ -242,7 +249,11 @@ Namespace Control
             MyBase.OnKeyDown(e)
         End Sub
 
-        ''' <summary>While ReadOnly, typed keys and clicks do not reach the picker.</summary>
+        ''' <summary>
+        ''' While ReadOnly, typed keys and clicks do not reach the picker. Mono raises no CloseUp:
+        ''' its calendar takes the focus from the click that opens it and gives it back on closing,
+        ''' which is taken as the close-up here.
+        ''' </summary>
         Protected Overrides Sub WndProc(ByRef m As Message)
             If _readOnly Then
                 Select Case m.Msg
@@ -250,6 +261,18 @@ Namespace Control
                         Return
                 End Select
             End If
+            Select Case m.Msg
+                Case WM_LBUTTONDOWN, WM_LBUTTONUP
+                    _clicking = (m.Msg = WM_LBUTTONDOWN)
+                Case WM_KILLFOCUS
+                    _droppedDown = _clicking
+                    _clicking = False
+                Case WM_SETFOCUS
+                    If _droppedDown Then
+                        _droppedDown = False
+                        OnCloseUp(EventArgs.Empty)
+                    End If
+            End Select
             MyBase.WndProc(m)
         End Sub
 #End Region

@@ -83,6 +83,17 @@ Namespace Layout
 #End Region
 
 #Region " Overridables "
+        ''' <summary>
+        ''' Restacks the controls in their z-order first: Mono can leave a label drawn over the
+        ''' text box it overlaps (when an empty auto-sized label lies between them).
+        ''' </summary>
+        Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+            For Each child As System.Windows.Forms.Control In Controls.Cast(Of System.Windows.Forms.Control)().Reverse().ToList()
+                child.BringToFront()
+            Next
+            MyBase.OnLoad(e)
+        End Sub
+
         ''' <summary>Edit was clicked: where _canEdit, enters edit mode.</summary>
         Protected Overridable Sub OnEditItemClick()
             If _canEdit Then

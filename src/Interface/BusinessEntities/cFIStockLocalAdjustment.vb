@@ -40,10 +40,13 @@ Namespace [Interface].BusinessEntities
         End Property
 
         Private _adjustmentQty As Integer?
-        ''' <summary>Boxes added (positive) or taken out (negative).</summary>
+        ''' <summary>
+        ''' Boxes added (positive) or taken out (negative); 0 until entered, as the screen takes
+        ''' it away from the inventory when the row is removed.
+        ''' </summary>
         Public Property AdjustmentQty() As Integer?
             Get
-                Return _adjustmentQty
+                Return If(_adjustmentQty, 0)
             End Get
             Set(ByVal value As Integer?)
                 SetField(_adjustmentQty, value, "AdjustmentQty")
@@ -73,7 +76,7 @@ Namespace [Interface].BusinessEntities
             If Not AdjustmentDt.HasValue Then
                 results.AddResult(New WICValidationResult(50004, Me, "AdjustmentDt"))
             End If
-            If Not AdjustmentQty.HasValue Then
+            If Not _adjustmentQty.HasValue Then
                 results.AddResult(New WICValidationResult(50005, Me, "AdjustmentQty"))
             End If
         End Sub

@@ -38,7 +38,7 @@ Namespace TALMEBEX.Services.Operations.BusinessObjects
         ''' <summary>Boxes not received, once recorded.</summary>
         Public Property BoxesNotReceivedNr As Integer?
 
-        ''' <summary>Staff person who recorded the receipt.</summary>
+        ''' <summary>Staff person who recorded the receipt; Guid.Empty until recorded.</summary>
         Public Property UpdateStfpID As Guid?
 
         ''' <summary>Staff person who verified the receipt.</summary>
