@@ -8,33 +8,16 @@ Namespace Control
     Public Class DataGridViewDatePickerColumn
         Inherits DataGridViewColumn
 
-        Private _customFormat As String = "MM/dd/yyyy"
-        Private _useUTC As Boolean
-
         ''' <summary>Creates the column with a date picker cell template.</summary>
         Public Sub New()
             MyBase.New(New DataGridViewDatePickerCell())
         End Sub
 
         ''' <summary>Format of the dates shown and edited.</summary>
-        Public Property CustomFormat() As String
-            Get
-                Return _customFormat
-            End Get
-            Set(ByVal value As String)
-                _customFormat = value
-            End Set
-        End Property
+        Public Property CustomFormat() As String = "MM/dd/yyyy"
 
         ''' <summary>Set by the designer (False); no effect.</summary>
         Public Property UseUTC() As Boolean
-            Get
-                Return _useUTC
-            End Get
-            Set(ByVal value As Boolean)
-                _useUTC = value
-            End Set
-        End Property
     End Class
 
     ''' <summary>

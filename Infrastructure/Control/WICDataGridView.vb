@@ -13,7 +13,6 @@ Namespace Control
         Private _addRowButton As Button
         Private _removeRowButton As Button
         Private _rowEditing As Integer = -1
-        Private _rowValid As Boolean = True
         ''' <summary>True while the current cell moves.</summary>
         Private _moving As Boolean
         ''' <summary>The bound list, watched for resets.</summary>
@@ -77,14 +76,7 @@ Namespace Control
         End Property
 
         ''' <summary>Whether the rows passed the screen's last validation.</summary>
-        Public Property RowValid() As Boolean
-            Get
-                Return _rowValid
-            End Get
-            Set(ByVal value As Boolean)
-                _rowValid = value
-            End Set
-        End Property
+        Public Property RowValid() As Boolean = True
 #End Region
 
         ''' <summary>

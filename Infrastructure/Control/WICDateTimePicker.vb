@@ -30,12 +30,6 @@ Namespace Control
         Private _readOnly As Boolean
         Private _canBeNull As Boolean
         Private _customFormat As String = Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern
-        Private _bindType As BindTypes
-        Private _dateType As DateTypes
-        Private _incompleteDate As Boolean
-        Private _suppressValidation As Boolean
-        Private _useUTC As Boolean
-        Private _usingShortDate As Boolean
         Private _clicking As Boolean
         Private _droppedDown As Boolean
 
@@ -118,63 +112,21 @@ Namespace Control
 
         ''' <summary>Kind of bound value (set by the designers; no effect).</summary>
         Public Property BindType() As BindTypes
-            Get
-                Return _bindType
-            End Get
-            Set(ByVal value As BindTypes)
-                _bindType = value
-            End Set
-        End Property
 
         ''' <summary>Kind of date (set by the designers; no effect, CustomFormat decides).</summary>
         Public Property DateType() As DateTypes
-            Get
-                Return _dateType
-            End Get
-            Set(ByVal value As DateTypes)
-                _dateType = value
-            End Set
-        End Property
 
         ''' <summary>Set by the designers; no effect.</summary>
         Public Property IncompleteDate() As Boolean
-            Get
-                Return _incompleteDate
-            End Get
-            Set(ByVal value As Boolean)
-                _incompleteDate = value
-            End Set
-        End Property
 
         ''' <summary>Set by the designers; no effect.</summary>
         Public Property SuppressValidation() As Boolean
-            Get
-                Return _suppressValidation
-            End Get
-            Set(ByVal value As Boolean)
-                _suppressValidation = value
-            End Set
-        End Property
 
         ''' <summary>Set by the designers (always False); no effect.</summary>
         Public Property UseUTC() As Boolean
-            Get
-                Return _useUTC
-            End Get
-            Set(ByVal value As Boolean)
-                _useUTC = value
-            End Set
-        End Property
 
         ''' <summary>Set by the designers; no effect.</summary>
         Public Property UsingShortDate() As Boolean
-            Get
-                Return _usingShortDate
-            End Get
-            Set(ByVal value As Boolean)
-                _usingShortDate = value
-            End Set
-        End Property
 #End Region
 
 #Region " Value handling "

@@ -12,8 +12,6 @@ Namespace Control
         Private _borderColor As Color = Color.LightGray
         Private _edgesSquare As Boolean
         Private _regionColor As Color = Color.Transparent
-        Private _readOnly As Boolean
-        Private _myReadOnly As Boolean
 #End Region
 
         ''' <summary>Creates the panel; it repaints its frame when resized.</summary>
@@ -59,23 +57,9 @@ Namespace Control
 
         ''' <summary>Read-only flag set by the designers; kept, with no effect on the panel.</summary>
         Public Property [ReadOnly]() As Boolean
-            Get
-                Return _readOnly
-            End Get
-            Set(ByVal value As Boolean)
-                _readOnly = value
-            End Set
-        End Property
 
         ''' <summary>Read-only flag set by the designers; kept, with no effect on the panel.</summary>
         Public Property MyReadOnly() As Boolean
-            Get
-                Return _myReadOnly
-            End Get
-            Set(ByVal value As Boolean)
-                _myReadOnly = value
-            End Set
-        End Property
 #End Region
 
         ''' <summary>Fills the region and draws the frame.</summary>

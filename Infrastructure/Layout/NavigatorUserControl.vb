@@ -20,7 +20,6 @@ Namespace Layout
         Private ReadOnly _btnEdit As New Button()
         Private ReadOnly _btnDelete As New Button()
         Private _bindingSource As BindingSource
-        Private _valueMember As String
         Private _enableNavigation As Boolean = True
         Private _addIsUsed As Boolean = True
         Private _addIsEnabled As Boolean
@@ -106,13 +105,6 @@ Namespace Layout
 
         ''' <summary>Property of an item that identifies it (kept for the screens).</summary>
         Public Property ValueMember() As String
-            Get
-                Return _valueMember
-            End Get
-            Set(ByVal value As String)
-                _valueMember = value
-            End Set
-        End Property
 
         ''' <summary>
         ''' Re-reads the list into the combo, and makes the form's next SetSecurity treat the
