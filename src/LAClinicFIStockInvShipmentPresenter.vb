@@ -364,7 +364,6 @@ Public Class LAClinicFIStockInvShipmentPresenter
         End If
         Return _saved
     End Function
-    <EventSubscription("Close", Thread:=ThreadOption.UserInterface)> _
     Protected Function CheckAndSave() As Boolean
         Dim continueYN As Boolean = True
         Dim res As DialogResult

@@ -963,7 +963,6 @@ Public Class LAClinicFIStockSummaryPresenter
 
 #Region "Check And Save when close View"
 
-    <EventSubscription("Close", Thread:=ThreadOption.UserInterface)> _
     Protected Function CheckAndSave() As Boolean
         View.setFocus()
 

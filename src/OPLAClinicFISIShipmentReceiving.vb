@@ -236,7 +236,7 @@ Public Class OPLAClinicFISIShipmentReceiving
     Private Sub SetUpdatedBy()
 
         Dim shipment As cFIStockStateShipment = DirectCast(bsStockShipment.Current, cFIStockStateShipment)
-        If _blnEdit AndAlso shipment.UpdateStfpID <> _presenter.StfpID Then
+        If _blnEdit AndAlso Not shipment.UpdateStfpID.Equals(_presenter.StfpID) Then
             ' With no received date and neither box count entered, nothing has been recorded yet,
             ' so the existing updater is kept.
             If Not shipment.ReceivedDt.HasValue AndAlso shipment.BoxesNotReceivedNr Is Nothing AndAlso shipment.BoxesReceivedNr Is Nothing Then
@@ -261,6 +261,10 @@ Public Class OPLAClinicFISIShipmentReceiving
 
         Dim shipment As cFIStockStateShipment = DirectCast(bsStockShipment.Current, cFIStockStateShipment)
         If Not shipment Is Nothing Then
+            ' Verifying ends edit mode, as leaving a record does, so SetUpdatedBy neither wipes the
+            ' new verifier nor stamps the verifier as the updater; a later Edit starts afresh.
+            _blnEdit = False
+            MakeReadOnly(True)
             ' The verifier is set before Validate so validation sees the shipment as verified; if
             ' validation fails it is rolled back below.
             shipment.VerifyStfpID = _presenter.StfpID
@@ -326,7 +330,7 @@ Public Class OPLAClinicFISIShipmentReceiving
                             If oShipment.ReceivedDt IsNot Nothing Then
                                 ' Received and verified needs a real received date plus non-empty
                                 ' verifier and updater.
-                                If oShipment.ReceivedDt.Value <> Date.MinValue AndAlso (oShipment.VerifyStfpID IsNot Nothing AndAlso oShipment.VerifyStfpID.Value <> Guid.Empty AndAlso oShipment.UpdateStfpID.Value <> Guid.Empty) Then
+                                If oShipment.ReceivedDt.Value <> Date.MinValue AndAlso (oShipment.VerifyStfpID IsNot Nothing AndAlso oShipment.VerifyStfpID.Value <> Guid.Empty AndAlso oShipment.UpdateStfpID.GetValueOrDefault() <> Guid.Empty) Then
                                     If oShipment.ShippedDt.ToLocalTime >= _presenter.RequiredDate Then
                                         _presenter.ShipmentList.Add(oShipment)
                                     End If
@@ -342,7 +346,7 @@ Public Class OPLAClinicFISIShipmentReceiving
                             If oShipment.ReceivedDt IsNot Nothing Then
                                 ' Received not verified needs a received date and updater but a
                                 ' verifier that is missing or Guid.Empty.
-                                If oShipment.ReceivedDt.Value <> Date.MinValue AndAlso oShipment.UpdateStfpID.Value <> Guid.Empty AndAlso ((oShipment.VerifyStfpID IsNot Nothing AndAlso oShipment.VerifyStfpID.Value = Guid.Empty) OrElse oShipment.VerifyStfpID Is Nothing) Then
+                                If oShipment.ReceivedDt.Value <> Date.MinValue AndAlso oShipment.UpdateStfpID.GetValueOrDefault() <> Guid.Empty AndAlso ((oShipment.VerifyStfpID IsNot Nothing AndAlso oShipment.VerifyStfpID.Value = Guid.Empty) OrElse oShipment.VerifyStfpID Is Nothing) Then
                                     If oShipment.ShippedDt.ToLocalTime >= _presenter.RequiredDate Then
                                         _presenter.ShipmentList.Add(oShipment)
                                     End If

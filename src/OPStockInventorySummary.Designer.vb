@@ -163,7 +163,7 @@ Partial Class OPStockInventorySummary
         'lblCurrentInventoryValue
         '
         Me.lblCurrentInventoryValue.AutoSize = True
-        Me.lblCurrentInventoryValue.DataBindings.Add(New TALMEBEX.Infrastructure.Control.WicBinding("Text", Me.bsThreshold, "currentInv", True, System.Windows.Forms.DataSourceUpdateMode.OnValidation, Nothing, "#,###"))
+        Me.lblCurrentInventoryValue.DataBindings.Add(New TALMEBEX.Infrastructure.Control.WicBinding("Text", Me.bsThreshold, "currentInv", True, System.Windows.Forms.DataSourceUpdateMode.OnValidation, Nothing, "#,##0"))
         Me.lblCurrentInventoryValue.Location = New System.Drawing.Point(314, 53)
         Me.lblCurrentInventoryValue.Name = "lblCurrentInventoryValue"
         Me.extBase.SetRequired(Me.lblCurrentInventoryValue, False)

@@ -207,7 +207,7 @@ Public Class OPStockInventorySummary
         ' Column 1 is the Quantity column. Its value before the edit is saved here, so
         ' CellValueChanged can apply only the change. Commas are stripped because the "N0" format
         ' displays thousands separators, so "1,250" parses as 1250.
-        If e.ColumnIndex = 1 AndAlso grdInventoryAdjustment.Rows(e.RowIndex).Cells(colAdjQuantity.Name).Value IsNot Nothing Then
+        If e.ColumnIndex = 1 Then
             Dim strInput As String = grdInventoryAdjustment.Rows(e.RowIndex).Cells(colAdjQuantity.Name).Value
             If Not String.IsNullOrEmpty(strInput) Then
                 _intAdjQuantity = Integer.Parse(strInput.Replace(",", ""))

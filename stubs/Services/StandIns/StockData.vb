@@ -101,8 +101,6 @@ Namespace TALMEBEX.ServiceStandIns
             receipt.FIStockStateShipmentList = element.<Shipment>.Select(Function(e) Fill(Of FIStockStateShipment)(e)).ToArray()
             For Each shipment As FIStockStateShipment In receipt.FIStockStateShipmentList
                 shipment.FSSR_ID = receipt.ID
-                ' The server holds Guid.Empty, not null, for a receipt nobody has recorded yet.
-                shipment.UpdateStfpID = If(shipment.UpdateStfpID, Guid.Empty)
             Next
             Return receipt
         End Function
