@@ -70,7 +70,7 @@ Public Class LAClinicFIStockSummaryPresenter
 #End Region
 
     <EventSubscription("LA/Clinic FI", Thread:=ThreadOption.UserInterface)> _
-    Public Sub StateEBTNodeSelected(ByVal sender As Object, ByVal e As EventArgs)
+    Public Sub LAClinicFINodeSelected(ByVal sender As Object, ByVal e As EventArgs)
         ' Tells CheckAndSave to keep the entity in WorkItem.State instead of dropping it.
         _laClinicFISelected = True
     End Sub
@@ -177,7 +177,7 @@ Public Class LAClinicFIStockSummaryPresenter
 
 #End Region
 
-#Region "Picture Box Property"
+#Region "Security"
     ''' <summary>
     ''' Checks permission for a clinic when clinicId is given; otherwise for the LA.
     ''' </summary>
@@ -254,7 +254,6 @@ Public Class LAClinicFIStockSummaryPresenter
     Public Overrides Sub OnViewReady()
         MyBase.OnViewReady()
         ' add save button on tool bar
-        MyBase.OnViewReady()
         AddSaveTask("Save", "&Save")
 
         ' When this view is reopened after the "LA/Clinic FI" event, the entity parked in
@@ -272,9 +271,6 @@ Public Class LAClinicFIStockSummaryPresenter
             Dim datasetEntity As TALMEBEX.Services.Operations.BusinessObjects.LAClinicFIStockDatasetEntity = _operationService.GetLAClinicFIStock()
             _LAClinicFIStock = _translator.Translate(Of cLAClinicFIStockDatasetEntity)(datasetEntity)
         End If
-        Dim viewName As String = "LA/Clinic FI Stock Inventory - Summary"
-        Dim updateLevel As Level = GetUpdateLevel(viewName)
-
         Dim clnList As ClientList(Of cClinicList)
         Dim isAdded As Boolean = False
         _userClinicList = New Dictionary(Of Guid, Guid)
@@ -286,8 +282,6 @@ Public Class LAClinicFIStockSummaryPresenter
             _userClinicList.Add(myCln.ID, myCln.LA_ID)
         Next
 
-        isAdded = False
-        clnList = New ClientList(Of cClinicList)
         clnList = _laService.GetClinics(False, True)
 
         ' Makes sure there is one LA-level threshold row per LA and one row per
@@ -410,7 +404,7 @@ Public Class LAClinicFIStockSummaryPresenter
         cacheSvc.UpdateAgencyClinic()
 
         For Each thresholdItem As cFIStockLocalThreshold In _LAClinicFIStock.cFIStockLocalThresholdList
-            Dim la As New cLocalAgency
+            Dim la As cLocalAgency
             _clinic = New cClinicList
 
             Dim boxesOrdered As Integer = 0
@@ -505,7 +499,6 @@ Public Class LAClinicFIStockSummaryPresenter
         Dim adjustment As Integer = 0
         Dim clinicFI As Integer = 0
         Dim totalWastage As Integer = 0
-        Dim faFacilityId As Object = thresholdItem.FFLAId
 
         ' If displaying local agency summary row, add both LA inventories and Clinic inventories which are inventory point out to it
         If thresholdItem.Cln_ID Is Nothing OrElse thresholdItem.Cln_ID = Guid.Empty Then
@@ -569,9 +562,7 @@ Public Class LAClinicFIStockSummaryPresenter
     ''' such row are skipped.
     ''' </summary>
     Private Sub AddClnInventoryToLA()
-        Dim clnCurInv As Integer = 0
         Dim laCurInvList As New Dictionary(Of Guid, Integer)
-        Dim newCurInvList As New List(Of Integer)
         For Each threshold As cFIStockLocalThreshold In _LAClinicFIStock.cFIStockLocalThresholdList
             Dim laThreshold As cFIStockLocalThreshold = Nothing
 
@@ -590,9 +581,9 @@ Public Class LAClinicFIStockSummaryPresenter
 
                 If laThreshold IsNot Nothing Then
                     If laCurInvList.ContainsKey(_clinic.LA_ID) Then
-                        laCurInvList(_clinic.LA_ID) += CInt(threshold.currentInv)
+                        laCurInvList(_clinic.LA_ID) += threshold.currentInv
                     Else
-                        laCurInvList.Add(_clinic.LA_ID, CInt(threshold.currentInv))
+                        laCurInvList.Add(_clinic.LA_ID, threshold.currentInv)
                     End If
 
 
@@ -634,10 +625,10 @@ Public Class LAClinicFIStockSummaryPresenter
                     Case Level.LA
                         Dim myClinic As Guid = _loginService.GetUserApplicationSetting.ClinicID
 
-                        For Each clinic As cFIStockLocalThreshold In _LAClinicFIStock.cFIStockLocalThresholdList
-                            If clinic.Cln_ID IsNot Nothing AndAlso clinic.Cln_ID <> Guid.Empty AndAlso clinic.clinicInvPt AndAlso clinic.ActiveRecord Then
-                                If clinic.Cln_ID = myClinic Then
-                                    Data.cFilterThresholdList.Add(clinic)
+                        For Each threshold As cFIStockLocalThreshold In _LAClinicFIStock.cFIStockLocalThresholdList
+                            If threshold.Cln_ID IsNot Nothing AndAlso threshold.Cln_ID <> Guid.Empty AndAlso threshold.clinicInvPt AndAlso threshold.ActiveRecord Then
+                                If threshold.Cln_ID = myClinic Then
+                                    Data.cFilterThresholdList.Add(threshold)
                                 End If
                             End If
                         Next
@@ -869,8 +860,6 @@ Public Class LAClinicFIStockSummaryPresenter
         ' ClearErrorMessages empties it.
         If (_strErrorMsg Is Nothing OrElse _strErrorMsg.Length <= 0) Then
 
-            Dim clinic As cClinicList = Nothing
-            Dim Lt As cFIStockLocalThreshold = Nothing
             Dim fflocal As cLocalAgency = Nothing
 
             ' Persist any data items that have been added/edited/deleted.
@@ -908,17 +897,17 @@ Public Class LAClinicFIStockSummaryPresenter
 
                 GetFilteredList()
 
-                For Each item1 As cFIStockLocalThreshold In _LAClinicFIStock.cFilterThresholdList
-                    fflocal = _laService.GetLocalAgency(item1.LA_ID)
+                For Each threshold As cFIStockLocalThreshold In _LAClinicFIStock.cFilterThresholdList
+                    fflocal = _laService.GetLocalAgency(threshold.LA_ID)
 
                     If fflocal IsNot Nothing Then
-                        item1.FFLAId = _laService.GetLocalAgency(item1.LA_ID).FFLocalAgencyID
+                        threshold.FFLAId = _laService.GetLocalAgency(threshold.LA_ID).FFLocalAgencyID
 
-                        If item1.Cln_ID IsNot Nothing AndAlso item1.Cln_ID <> Guid.Empty Then
-                            item1.FFClinicId = _laService.GetClinic(item1.LA_ID, item1.Cln_ID).FFClinicID
+                        If threshold.Cln_ID IsNot Nothing AndAlso threshold.Cln_ID <> Guid.Empty Then
+                            threshold.FFClinicId = _laService.GetClinic(threshold.LA_ID, threshold.Cln_ID).FFClinicID
                         End If
 
-                        GetWarning(item1)
+                        GetWarning(threshold)
                     End If
 
                 Next
@@ -1024,7 +1013,6 @@ Public Class LAClinicFIStockSummaryPresenter
     Public Sub ClearErrorMessages()
         Dim errMsgCol As New ClientList(Of cErrorMessage)
 
-        errMsgCol.Clear()
         If (_strErrorMsg IsNot Nothing) Then
             _strErrorMsg.Length = 0
         End If
