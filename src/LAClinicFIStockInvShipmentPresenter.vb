@@ -165,20 +165,17 @@ Public Class LAClinicFIStockInvShipmentPresenter
         View.SetCursor(Cursors.Default)
     End Sub
 
-    Public Function Setsecurity(ByVal viewName As String, ByVal LAID As Guid?, ByVal clinicID As Guid?) As IUnitAccess
+    Public Function GetUnitPermission(ByVal viewName As String, ByVal LAID As Guid?, ByVal clinicID As Guid?) As IUnitAccess
         Dim _securityService As ISecurityService = WorkItem.Services.Get(Of ISecurityService)(True)
-        Dim _iaccess As IUnitAccess = _securityService.GetUnitPermission(viewName, LAID, clinicID)
-        Return _iaccess
+        Return _securityService.GetUnitPermission(viewName, LAID, clinicID)
     End Function
     Public Function GetViewLevelAccess(ByVal viewName As String) As Level
         Dim _securityService As ISecurityService = WorkItem.Services.Get(Of ISecurityService)(True)
-        Dim _lev As Level = _securityService.GetViewPermissionLevel(viewName)
-        Return _lev
+        Return _securityService.GetViewPermissionLevel(viewName)
     End Function
     Public Function GetUpdateLevel(ByVal viewName As String) As Level
         Dim _securityService As ISecurityService = WorkItem.Services.Get(Of ISecurityService)(True)
-        Dim _lev As Level = _securityService.GetUpdatePermissionLevel(viewName)
-        Return _lev
+        Return _securityService.GetUpdatePermissionLevel(viewName)
     End Function
     Private Sub GetData()
         ' Runs again after every save, so each receipt's filtered list is emptied first.
@@ -238,7 +235,7 @@ Public Class LAClinicFIStockInvShipmentPresenter
                                 ' Shipped dates are turned into local time before they are
                                 ' compared with the local-date cutoff.
                                 If _shp.Cln_ID = _clinicID AndAlso (_shp.ShippedDt.ToLocalTime >= Me.RequiredDate) Then
-                                    Dim _iAccess As IUnitAccess = Setsecurity(_viewName, _shp.LA_ID, _shp.Cln_ID)
+                                    Dim _iAccess As IUnitAccess = GetUnitPermission(_viewName, _shp.LA_ID, _shp.Cln_ID)
                                     If _iAccess.CanAccess Then
                                         _cfi.cFilteredShipmentList.Add(_shp)
                                     End If
@@ -253,7 +250,7 @@ Public Class LAClinicFIStockInvShipmentPresenter
                             For Each _shp As cFIStockStateShipment In _cfi.cFIStockStateShipmentList
                                 If _shp.LA_ID = _laID AndAlso (_shp.ShippedDt.ToLocalTime >= Me.RequiredDate) Then
                                     ' Nothing as the clinic asks for agency-level permission.
-                                    Dim _iAccess As IUnitAccess = Setsecurity(_viewName, _shp.LA_ID, Nothing)
+                                    Dim _iAccess As IUnitAccess = GetUnitPermission(_viewName, _shp.LA_ID, Nothing)
                                     If _iAccess.CanAccess Then
                                         _cfi.cFilteredShipmentList.Add(_shp)
                                     End If
@@ -264,7 +261,7 @@ Public Class LAClinicFIStockInvShipmentPresenter
                         ' Update level Four takes any agency the user has unit access to.
                         For Each _cfi As cFIStockStateReceipt In _LAClinicFIStock.cFIStockStateReceiptList
                             For Each _shp As cFIStockStateShipment In _cfi.cFIStockStateShipmentList
-                                Dim _iAccess As IUnitAccess = Setsecurity(_viewName, _shp.LA_ID, Nothing)
+                                Dim _iAccess As IUnitAccess = GetUnitPermission(_viewName, _shp.LA_ID, Nothing)
                                 If _iAccess.CanAccess AndAlso (_shp.ShippedDt.ToLocalTime >= Me.RequiredDate) Then
                                     _cfi.cFilteredShipmentList.Add(_shp)
                                 End If
@@ -277,7 +274,7 @@ Public Class LAClinicFIStockInvShipmentPresenter
                         ' View level Two skips shipments that have no clinic, then checks
                         ' access for the agency and clinic.
                         If _shp.Cln_ID IsNot Nothing AndAlso (_shp.ShippedDt.ToLocalTime >= Me.RequiredDate) Then
-                            Dim _iAccess As IUnitAccess = Setsecurity(_viewName, _shp.LA_ID, _shp.Cln_ID)
+                            Dim _iAccess As IUnitAccess = GetUnitPermission(_viewName, _shp.LA_ID, _shp.Cln_ID)
                             If _iAccess.CanAccess Then
                                 _cfi.cFilteredShipmentList.Add(_shp)
                             End If
@@ -287,7 +284,7 @@ Public Class LAClinicFIStockInvShipmentPresenter
             Case Level.Three
                 For Each _cfi As cFIStockStateReceipt In _LAClinicFIStock.cFIStockStateReceiptList
                     For Each _shp As cFIStockStateShipment In _cfi.cFIStockStateShipmentList
-                        Dim _iAccess As IUnitAccess = Setsecurity(_viewName, _shp.LA_ID, Nothing)
+                        Dim _iAccess As IUnitAccess = GetUnitPermission(_viewName, _shp.LA_ID, Nothing)
                         If _iAccess.CanAccess AndAlso (_shp.ShippedDt.ToLocalTime >= Me.RequiredDate) Then
                             _cfi.cFilteredShipmentList.Add(_shp)
                         End If

@@ -181,26 +181,23 @@ Public Class LAClinicFIStockSummaryPresenter
     ''' <summary>
     ''' Checks permission for a clinic when clinicId is given; otherwise for the LA.
     ''' </summary>
-    Public Function Setsecurity(ByVal viewName As String, ByVal LAID As Guid, ByVal clinicId As Guid?) As IUnitAccess
+    Public Function GetUnitPermission(ByVal viewName As String, ByVal LAID As Guid, ByVal clinicId As Guid?) As IUnitAccess
         Dim securitySvc As ISecurityService
         securitySvc = WorkItem.Services.Get(Of ISecurityService)(True)
 
-        Dim unitPermission = securitySvc.GetUnitPermission(viewName, LAID, clinicId)
-        Return unitPermission
+        Return securitySvc.GetUnitPermission(viewName, LAID, clinicId)
     End Function
 
     Public Function GetViewLevelAccess(viewName As String) As Level
         Dim securityService As ISecurityService
         securityService = WorkItem.Services.Get(Of ISecurityService)(True)
-        Dim viewLevel As Level = securityService.GetViewPermissionLevel(viewName)
-        Return viewLevel
+        Return securityService.GetViewPermissionLevel(viewName)
     End Function
 
     Function GetUpdateLevel(viewName As String) As Level
         Dim securityService As ISecurityService
         securityService = WorkItem.Services.Get(Of ISecurityService)(True)
-        Dim updateLevel As Level = securityService.GetUpdatePermissionLevel(viewName)
-        Return updateLevel
+        Return securityService.GetUpdatePermissionLevel(viewName)
     End Function
 
 #End Region
@@ -811,9 +808,9 @@ Public Class LAClinicFIStockSummaryPresenter
         ' permission. Otherwise the LA permission is used.
         If item.FFClinicId > 0 Then
             faFacilityId = faFacilityId & " - " & item.FFClinicId.ToString
-            laSecurity = Setsecurity("LA/Clinic FI Stock Inventory - Summary", item.LA_ID, item.Cln_ID)
+            laSecurity = GetUnitPermission("LA/Clinic FI Stock Inventory - Summary", item.LA_ID, item.Cln_ID)
         Else
-            laSecurity = Setsecurity("LA/Clinic FI Stock Inventory - Summary", item.LA_ID, Nothing)
+            laSecurity = GetUnitPermission("LA/Clinic FI Stock Inventory - Summary", item.LA_ID, Nothing)
         End If
 
         ' The warning is set only for units the user can edit. For other units, WarningMsg and

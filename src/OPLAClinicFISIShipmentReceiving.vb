@@ -85,9 +85,9 @@ Public Class OPLAClinicFISIShipmentReceiving
             ' Security is checked at clinic level when the shipment has a clinic, otherwise at
             ' local agency level.
             If cln.Cln_ID.HasValue AndAlso cln.Cln_ID.Value <> Guid.Empty Then
-                useraccess = _presenter.Setsecurity("LA/Clinic FI Stock Inventory - Shipment Receiving", cln.LA_ID, cln.Cln_ID)
+                useraccess = _presenter.GetUnitPermission("LA/Clinic FI Stock Inventory - Shipment Receiving", cln.LA_ID, cln.Cln_ID)
             Else
-                useraccess = _presenter.Setsecurity("LA/Clinic FI Stock Inventory - Shipment Receiving", cln.LA_ID, Nothing)
+                useraccess = _presenter.GetUnitPermission("LA/Clinic FI Stock Inventory - Shipment Receiving", cln.LA_ID, Nothing)
             End If
 
             If useraccess IsNot Nothing Then

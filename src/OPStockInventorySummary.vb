@@ -81,9 +81,9 @@ Public Class OPStockInventorySummary
             Dim theAccess As IUnitAccess = Nothing
             ' An empty Guid is treated as no clinic, so access is checked at the LA level only.
             If currentBoundItem.Cln_ID.HasValue AndAlso currentBoundItem.Cln_ID.Value <> Guid.Empty Then
-                theAccess = _presenter.Setsecurity("LA/Clinic FI Stock Inventory - Summary", currentBoundItem.LA_ID, currentBoundItem.Cln_ID)
+                theAccess = _presenter.GetUnitPermission("LA/Clinic FI Stock Inventory - Summary", currentBoundItem.LA_ID, currentBoundItem.Cln_ID)
             Else
-                theAccess = _presenter.Setsecurity("LA/Clinic FI Stock Inventory - Summary", currentBoundItem.LA_ID, Nothing)
+                theAccess = _presenter.GetUnitPermission("LA/Clinic FI Stock Inventory - Summary", currentBoundItem.LA_ID, Nothing)
             End If
             If Not theAccess Is Nothing Then
                 Me._canEdit = theAccess.CanEdit
