@@ -3,7 +3,7 @@ Imports TALMEBEX.LAClinicFIStockInventory.Interface
 
 ''' <summary>
 ''' Stock summary view contract. refreshData(Guid) refreshes a single threshold, while
-''' refreshData() clears the whole grid before refreshing. CurrentMessage is read-only and
+''' refreshData() clears the whole grid before refreshing. CurrentThreshold is read-only and
 ''' returns the selected cFIStockLocalThreshold, so callers cannot set the selection through it.
 ''' </summary>
 Public Interface ILAClinicFIStockSummary
@@ -48,7 +48,7 @@ Public Interface ILAClinicFIStockSummary
    ''' Get current selected threshold
    ''' </summary>
    ''' <value>The current selected threshold</value>
-   ReadOnly Property CurrentMessage() As BusinessEntities.cFIStockLocalThreshold
+   ReadOnly Property CurrentThreshold() As BusinessEntities.cFIStockLocalThreshold
 
 #End Region
 End Interface

@@ -851,7 +851,7 @@ Public Class LAClinicFIStockSummaryPresenter
         View.setFocus()
 
         Dim result As Boolean = True
-        Dim thresholdItem As cFIStockLocalThreshold = View.CurrentMessage
+        Dim thresholdItem As cFIStockLocalThreshold = View.CurrentThreshold
 
         ' Saving is refused while Validate or an earlier attempt has left error text.
         ' ClearErrorMessages empties it.

@@ -155,7 +155,7 @@ Public Class OPStockInventorySummary
         Me.txtFocus.Focus()
     End Sub
 
-    Public ReadOnly Property CurrentMessage() As cFIStockLocalThreshold Implements ILAClinicFIStockSummary.CurrentMessage
+    Public ReadOnly Property CurrentThreshold() As cFIStockLocalThreshold Implements ILAClinicFIStockSummary.CurrentThreshold
         Get
             ' Nothing when the list is empty.
             Return CType(bsThreshold.Current, cFIStockLocalThreshold)
@@ -170,8 +170,8 @@ Public Class OPStockInventorySummary
         End If
         If grdInventoryAdjustment.RowValid Then
             bsAdjustment.AddNew()
-            ' Moves to column 0, the adjustment date, of the new row.
-            grdInventoryAdjustment.CurrentCell = grdInventoryAdjustment.Item(0, grdInventoryAdjustment.CurrentCell.RowIndex)
+            ' Moves to the adjustment date of the new row.
+            grdInventoryAdjustment.CurrentCell = grdInventoryAdjustment.Item(colAdjDate.Index, grdInventoryAdjustment.CurrentCell.RowIndex)
             grdInventoryAdjustment.BeginEdit(True)
         End If
     End Sub
@@ -185,7 +185,7 @@ Public Class OPStockInventorySummary
                 ' months of supply are recomputed.
                 currentBoundItem.currentInv -= current.AdjustmentQty
                 If currentBoundItem.recdQuantity Then
-                    currentBoundItem.invMonths = CInt(currentBoundItem.currentInv * 12) / CInt(currentBoundItem.recdQuantity)
+                    currentBoundItem.invMonths = (currentBoundItem.currentInv * 12) / currentBoundItem.recdQuantity
                 End If
                 ' Rows already saved are kept in the deleted list so they can be removed from
                 ' storage. Rows that were never saved are simply dropped.
@@ -204,10 +204,10 @@ Public Class OPStockInventorySummary
     End Sub
 
     Private Sub grdInventoryAdjustment_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles grdInventoryAdjustment.CellBeginEdit
-        ' Column 1 is the Quantity column. Its value before the edit is saved here, so
+        ' The Quantity column's value before the edit is saved here, so
         ' CellValueChanged can apply only the change. Commas are stripped because the "N0" format
         ' displays thousands separators, so "1,250" parses as 1250.
-        If e.ColumnIndex = 1 Then
+        If e.ColumnIndex = colAdjQuantity.Index Then
             Dim strInput As String = grdInventoryAdjustment.Rows(e.RowIndex).Cells(colAdjQuantity.Name).Value
             If Not String.IsNullOrEmpty(strInput) Then
                 _intAdjQuantity = Integer.Parse(strInput.Replace(",", ""))
@@ -217,7 +217,7 @@ Public Class OPStockInventorySummary
         End If
     End Sub
     Private Sub grdInventoryAdjustment_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grdInventoryAdjustment.CellValueChanged
-        If e.ColumnIndex = 1 AndAlso e.RowIndex >= 0 Then
+        If e.ColumnIndex = colAdjQuantity.Index AndAlso e.RowIndex >= 0 Then
             Dim intNewAdj As Integer
 
             Dim strInput As String = CType(grdInventoryAdjustment.Rows(e.RowIndex).Cells(colAdjQuantity.Name).Value, String)
@@ -235,7 +235,7 @@ Public Class OPStockInventorySummary
             ' was. With 500 on hand and 1,200 received in the year, 500 * 12 / 1200 = 5 months of
             ' supply.
             If currentBoundItem.recdQuantity Then
-                currentBoundItem.invMonths = CInt(currentBoundItem.currentInv * 12) / CInt(currentBoundItem.recdQuantity)
+                currentBoundItem.invMonths = (currentBoundItem.currentInv * 12) / currentBoundItem.recdQuantity
             End If
 
             _presenter.GetWarning(Me.currentBoundItem)
@@ -251,11 +251,11 @@ Public Class OPStockInventorySummary
         End If
 
         ' Quantities accept commas and may be negative, since an adjustment can lower stock.
-        If TypeOf (grdInventoryAdjustment.EditingControl) Is TextBox AndAlso (grdInventoryAdjustment.CurrentCell.ColumnIndex = 1) Then
+        If TypeOf (grdInventoryAdjustment.EditingControl) Is TextBox AndAlso (grdInventoryAdjustment.CurrentCell.ColumnIndex = colAdjQuantity.Index) Then
             extBase.SetValueType(CType(grdInventoryAdjustment.EditingControl, System.Windows.Forms.TextBox), AcceptedType.IntegerWithCommas)
             extBase.SetCanBeNegative(CType(grdInventoryAdjustment.EditingControl, System.Windows.Forms.TextBox), True)
         End If
-        If TypeOf (grdInventoryAdjustment.EditingControl) Is TextBox AndAlso (grdInventoryAdjustment.CurrentCell.ColumnIndex = 2) Then
+        If TypeOf (grdInventoryAdjustment.EditingControl) Is TextBox AndAlso (grdInventoryAdjustment.CurrentCell.ColumnIndex = colAdjExplanation.Index) Then
             extBase.SetValueType(CType(grdInventoryAdjustment.EditingControl, System.Windows.Forms.TextBox), AcceptedType.AllCharacters)
             extBase.SetCanBeNegative(CType(grdInventoryAdjustment.EditingControl, System.Windows.Forms.TextBox), True)
         End If
@@ -266,7 +266,7 @@ Public Class OPStockInventorySummary
         If _enableValidate Then
             ' An empty order date (Date.MinValue) also clears the order quantity, so the quantity
             ' and the date stay set or empty together.
-            If CType(Me.dtmCurrentOrderDate, WICDateTimePicker).Value = Date.MinValue AndAlso Not Me.currentBoundItem Is Nothing Then
+            If Me.dtmCurrentOrderDate.Value = Date.MinValue AndAlso Not Me.currentBoundItem Is Nothing Then
                 currentBoundItem.OrderQty = Nothing
                 Me.txtCurrentOnOrder.Text = Nothing
                 Me.NavigatorControl.EnableNavigation = _presenter.Validate(currentBoundItem)
@@ -274,7 +274,7 @@ Public Class OPStockInventorySummary
                 _presenter.GetWarning(Me.currentBoundItem)
             End If
             extBase.SetRequired(Me.lblCurrentOrderDate, Not String.IsNullOrEmpty(txtCurrentOnOrder.Text))
-            extBase.SetRequired(Me.lblCurrentlyOnOrder, CType(Me.dtmCurrentOrderDate, WICDateTimePicker).Value > Date.MinValue)
+            extBase.SetRequired(Me.lblCurrentlyOnOrder, Me.dtmCurrentOrderDate.Value > Date.MinValue)
         End If
     End Sub
 
@@ -289,7 +289,7 @@ Public Class OPStockInventorySummary
 
     ' On Validated, after the binding took the text: the entities notify changes (Mono's BindingSource
     ' watches no other way), and the reset that follows would put the old quantity back.
-    Private Sub txtCurrentOnOrder_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCurrentOnOrder.Validated
+    Private Sub txtCurrentOnOrder_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCurrentOnOrder.Validated
         If _enableValidate Then
             ' Clearing the quantity clears the order date, the reverse of
             ' CheckAndSetCurrentOnOrder.
@@ -298,7 +298,7 @@ Public Class OPStockInventorySummary
 
             End If
             extBase.SetRequired(Me.lblCurrentOrderDate, Not String.IsNullOrEmpty(txtCurrentOnOrder.Text))
-            extBase.SetRequired(Me.lblCurrentlyOnOrder, CType(Me.dtmCurrentOrderDate, WICDateTimePicker).Value > Date.MinValue)
+            extBase.SetRequired(Me.lblCurrentlyOnOrder, Me.dtmCurrentOrderDate.Value > Date.MinValue)
         End If
     End Sub
 
