@@ -180,13 +180,12 @@ Public Class LAClinicFIStockInvShipmentPresenter
     Private Sub GetData()
         ' Runs again after every save, so each receipt's filtered list is emptied first.
         ' Without that, GetFilteredList would add the same shipments twice.
-        For Each _cfi As cFIStockStateReceipt In _LAClinicFIStock.cFIStockStateReceiptList
-            If _cfi.cFilteredShipmentList.Count > 0 Then
-                _cfi.cFilteredShipmentList.Clear()
+        For Each _receipt As cFIStockStateReceipt In _LAClinicFIStock.cFIStockStateReceiptList
+            If _receipt.cFilteredShipmentList.Count > 0 Then
+                _receipt.cFilteredShipmentList.Clear()
             End If
-            For Each _shp As cFIStockStateShipment In _cfi.cFIStockStateShipmentList
-                Dim _LA As New cLocalAgency()
-                _LA = _laService.GetLocalAgency(_shp.LA_ID)
+            For Each _shp As cFIStockStateShipment In _receipt.cFIStockStateShipmentList
+                Dim _LA As cLocalAgency = _laService.GetLocalAgency(_shp.LA_ID)
                 _shp.ClinicName = _laService.GetClinicIDClinicName(_shp.Cln_ID)
                 ' The display name is the agency ID and the agency name, separated by two
                 ' spaces.
@@ -206,8 +205,8 @@ Public Class LAClinicFIStockInvShipmentPresenter
                 ' The box numbers are an inclusive range. For example, boxes 101 to 110 give
                 ' 10 boxes, and at 50 per box a total of 500.
                 _shp.BoxQuantity = (_shp.EndBoxNr - _shp.BeginBoxNr) + 1
-                _shp.TotalQuantity = (_shp.BoxQuantity * _cfi.QuantityPerBoxNr)
-                _shp.QuantityPerBox = CInt(_cfi.QuantityPerBoxNr)
+                _shp.TotalQuantity = (_shp.BoxQuantity * _receipt.QuantityPerBoxNr)
+                _shp.QuantityPerBox = _receipt.QuantityPerBoxNr
             Next
         Next
 
@@ -230,14 +229,14 @@ Public Class LAClinicFIStockInvShipmentPresenter
                         ' Update level Two is limited to the user's own clinic, and unit
                         ' access is checked for that agency and clinic.
                         Dim _clinicID As Guid = _loginService.GetUserApplicationSetting().ClinicID
-                        For Each _cfi As cFIStockStateReceipt In _LAClinicFIStock.cFIStockStateReceiptList
-                            For Each _shp As cFIStockStateShipment In _cfi.cFIStockStateShipmentList
+                        For Each _receipt As cFIStockStateReceipt In _LAClinicFIStock.cFIStockStateReceiptList
+                            For Each _shp As cFIStockStateShipment In _receipt.cFIStockStateShipmentList
                                 ' Shipped dates are turned into local time before they are
                                 ' compared with the local-date cutoff.
                                 If _shp.Cln_ID = _clinicID AndAlso (_shp.ShippedDt.ToLocalTime >= Me.RequiredDate) Then
                                     Dim _iAccess As IUnitAccess = GetUnitPermission(_viewName, _shp.LA_ID, _shp.Cln_ID)
                                     If _iAccess.CanAccess Then
-                                        _cfi.cFilteredShipmentList.Add(_shp)
+                                        _receipt.cFilteredShipmentList.Add(_shp)
                                     End If
                                 End If
                             Next
@@ -246,57 +245,57 @@ Public Class LAClinicFIStockInvShipmentPresenter
                         ' Update level Three is limited to the user's own agency, and access
                         ' is checked at agency level only.
                         Dim _laID As Guid = _loginService.GetUserApplicationSetting().LAID
-                        For Each _cfi As cFIStockStateReceipt In _LAClinicFIStock.cFIStockStateReceiptList
-                            For Each _shp As cFIStockStateShipment In _cfi.cFIStockStateShipmentList
+                        For Each _receipt As cFIStockStateReceipt In _LAClinicFIStock.cFIStockStateReceiptList
+                            For Each _shp As cFIStockStateShipment In _receipt.cFIStockStateShipmentList
                                 If _shp.LA_ID = _laID AndAlso (_shp.ShippedDt.ToLocalTime >= Me.RequiredDate) Then
                                     ' Nothing as the clinic asks for agency-level permission.
                                     Dim _iAccess As IUnitAccess = GetUnitPermission(_viewName, _shp.LA_ID, Nothing)
                                     If _iAccess.CanAccess Then
-                                        _cfi.cFilteredShipmentList.Add(_shp)
+                                        _receipt.cFilteredShipmentList.Add(_shp)
                                     End If
                                 End If
                             Next
                         Next
                     Case Level.Four
                         ' Update level Four takes any agency the user has unit access to.
-                        For Each _cfi As cFIStockStateReceipt In _LAClinicFIStock.cFIStockStateReceiptList
-                            For Each _shp As cFIStockStateShipment In _cfi.cFIStockStateShipmentList
+                        For Each _receipt As cFIStockStateReceipt In _LAClinicFIStock.cFIStockStateReceiptList
+                            For Each _shp As cFIStockStateShipment In _receipt.cFIStockStateShipmentList
                                 Dim _iAccess As IUnitAccess = GetUnitPermission(_viewName, _shp.LA_ID, Nothing)
                                 If _iAccess.CanAccess AndAlso (_shp.ShippedDt.ToLocalTime >= Me.RequiredDate) Then
-                                    _cfi.cFilteredShipmentList.Add(_shp)
+                                    _receipt.cFilteredShipmentList.Add(_shp)
                                 End If
                             Next
                         Next
                 End Select
             Case Level.Two
-                For Each _cfi As cFIStockStateReceipt In _LAClinicFIStock.cFIStockStateReceiptList
-                    For Each _shp As cFIStockStateShipment In _cfi.cFIStockStateShipmentList
+                For Each _receipt As cFIStockStateReceipt In _LAClinicFIStock.cFIStockStateReceiptList
+                    For Each _shp As cFIStockStateShipment In _receipt.cFIStockStateShipmentList
                         ' View level Two skips shipments that have no clinic, then checks
                         ' access for the agency and clinic.
                         If _shp.Cln_ID IsNot Nothing AndAlso (_shp.ShippedDt.ToLocalTime >= Me.RequiredDate) Then
                             Dim _iAccess As IUnitAccess = GetUnitPermission(_viewName, _shp.LA_ID, _shp.Cln_ID)
                             If _iAccess.CanAccess Then
-                                _cfi.cFilteredShipmentList.Add(_shp)
+                                _receipt.cFilteredShipmentList.Add(_shp)
                             End If
                         End If
                     Next
                 Next
             Case Level.Three
-                For Each _cfi As cFIStockStateReceipt In _LAClinicFIStock.cFIStockStateReceiptList
-                    For Each _shp As cFIStockStateShipment In _cfi.cFIStockStateShipmentList
+                For Each _receipt As cFIStockStateReceipt In _LAClinicFIStock.cFIStockStateReceiptList
+                    For Each _shp As cFIStockStateShipment In _receipt.cFIStockStateShipmentList
                         Dim _iAccess As IUnitAccess = GetUnitPermission(_viewName, _shp.LA_ID, Nothing)
                         If _iAccess.CanAccess AndAlso (_shp.ShippedDt.ToLocalTime >= Me.RequiredDate) Then
-                            _cfi.cFilteredShipmentList.Add(_shp)
+                            _receipt.cFilteredShipmentList.Add(_shp)
                         End If
                     Next
                 Next
             Case Level.Four
-                For Each _cfi As cFIStockStateReceipt In _LAClinicFIStock.cFIStockStateReceiptList
-                    For Each _shp As cFIStockStateShipment In _cfi.cFIStockStateShipmentList
+                For Each _receipt As cFIStockStateReceipt In _LAClinicFIStock.cFIStockStateReceiptList
+                    For Each _shp As cFIStockStateShipment In _receipt.cFIStockStateShipmentList
                         ' View level Four lists every shipment in the history period, with no
                         ' unit access check.
-                        If _shp.ShippedDt.ToLocalTime.ToLocalTime >= Me.RequiredDate Then
-                            _cfi.cFilteredShipmentList.Add(_shp)
+                        If _shp.ShippedDt.ToLocalTime >= Me.RequiredDate Then
+                            _receipt.cFilteredShipmentList.Add(_shp)
                         End If
                     Next
                 Next
@@ -416,7 +415,6 @@ Public Class LAClinicFIStockInvShipmentPresenter
     ''' </summary>
     Public Sub ClearErrorMessages()
         Dim _brokenRules As New ClientList(Of cErrorMessage)
-        _brokenRules.Clear()
         If _strErrorMsg IsNot Nothing Then
             _strErrorMsg.Length = 0
         End If
