@@ -78,16 +78,16 @@ Public Class OPLAClinicFISIShipmentReceiving
 
     Protected Overrides Sub SetSecurity()
 
-        Dim cln As cFIStockStateShipment = DirectCast(bsStockShipment.Current, cFIStockStateShipment)
+        Dim shipment As cFIStockStateShipment = DirectCast(bsStockShipment.Current, cFIStockStateShipment)
 
-        If Not cln Is Nothing Then
+        If Not shipment Is Nothing Then
             Dim useraccess As IUnitAccess = Nothing
             ' Security is checked at clinic level when the shipment has a clinic, otherwise at
             ' local agency level.
-            If cln.Cln_ID.HasValue AndAlso cln.Cln_ID.Value <> Guid.Empty Then
-                useraccess = _presenter.GetUnitPermission("LA/Clinic FI Stock Inventory - Shipment Receiving", cln.LA_ID, cln.Cln_ID)
+            If shipment.Cln_ID.HasValue AndAlso shipment.Cln_ID.Value <> Guid.Empty Then
+                useraccess = _presenter.GetUnitPermission("LA/Clinic FI Stock Inventory - Shipment Receiving", shipment.LA_ID, shipment.Cln_ID)
             Else
-                useraccess = _presenter.GetUnitPermission("LA/Clinic FI Stock Inventory - Shipment Receiving", cln.LA_ID, Nothing)
+                useraccess = _presenter.GetUnitPermission("LA/Clinic FI Stock Inventory - Shipment Receiving", shipment.LA_ID, Nothing)
             End If
 
             If useraccess IsNot Nothing Then
@@ -274,23 +274,23 @@ Public Class OPLAClinicFISIShipmentReceiving
                 shipment.VerifyStfpID = Guid.Empty
                 shipment.VerifyStfpName = Nothing
             Else
-                Dim ht As New Collections.Hashtable
-                ht.Add("LA_ID", shipment.LA_ID)
+                Dim thresholdQuery As New Collections.Hashtable
+                thresholdQuery.Add("LA_ID", shipment.LA_ID)
                 ' Guid.Empty stands for "no clinic", so agency-level thresholds are matched when
                 ' the shipment has no clinic.
                 If shipment.Cln_ID.HasValue AndAlso shipment.Cln_ID.Value <> Guid.Empty Then
-                    ht.Add("cln_ID", shipment.Cln_ID)
+                    thresholdQuery.Add("cln_ID", shipment.Cln_ID)
                 Else
-                    ht.Add("cln_ID", Guid.Empty)
+                    thresholdQuery.Add("cln_ID", Guid.Empty)
                 End If
 
-                Dim threshold As New ClientList(Of cFIStockLocalThreshold)
-                _presenter.Data.cFIStockLocalThresholdList.FindIntheList(ht, threshold)
+                Dim thresholds As New ClientList(Of cFIStockLocalThreshold)
+                _presenter.Data.cFIStockLocalThresholdList.FindIntheList(thresholdQuery, thresholds)
                 ' A verified receipt satisfies the pending reorder, so the order date and quantity
                 ' of every matching threshold are cleared.
-                For Each oTh As cFIStockLocalThreshold In threshold
-                    oTh.OrderDt = Nothing
-                    oTh.OrderQty = Nothing
+                For Each threshold As cFIStockLocalThreshold In thresholds
+                    threshold.OrderDt = Nothing
+                    threshold.OrderQty = Nothing
                 Next
 
             End If
@@ -302,8 +302,8 @@ Public Class OPLAClinicFISIShipmentReceiving
     Private Sub FilterData()
         ' With no receipts, ShipmentList is left as it is rather than cleared; the binding is
         ' still reset and security re-applied.
-        Dim btest As Boolean = ((_presenter.Data.cFIStockStateReceiptList.Count > 0))
-        If btest Then
+        Dim hasReceipts As Boolean = ((_presenter.Data.cFIStockStateReceiptList.Count > 0))
+        If hasReceipts Then
             If _presenter.ShipmentList.Count > 0 Then
                 _presenter.ShipmentList.Clear()
             End If
