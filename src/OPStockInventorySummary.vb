@@ -177,8 +177,8 @@ Public Class OPStockInventorySummary
     End Sub
 
     Private Sub btnRemoveRow_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRemoveRow.Click
-        Dim success As Boolean = _presenter.GetDeleteConfirmation("Inventory Adjustment Record")
-        If success Then
+        Dim confirmed As Boolean = _presenter.GetDeleteConfirmation("Inventory Adjustment Record")
+        If confirmed Then
             Dim current As cFIStockLocalAdjustment = CType(bsAdjustment.Current, cFIStockLocalAdjustment)
             If Not current Is Nothing Then
                 ' Removing an adjustment reverses its effect on current inventory before the
