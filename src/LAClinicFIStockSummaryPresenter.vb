@@ -898,7 +898,7 @@ Public Class LAClinicFIStockSummaryPresenter
                     fflocal = _laService.GetLocalAgency(threshold.LA_ID)
 
                     If fflocal IsNot Nothing Then
-                        threshold.FFLAId = _laService.GetLocalAgency(threshold.LA_ID).FFLocalAgencyID
+                        threshold.FFLAId = fflocal.FFLocalAgencyID
 
                         If threshold.Cln_ID IsNot Nothing AndAlso threshold.Cln_ID <> Guid.Empty Then
                             threshold.FFClinicId = _laService.GetClinic(threshold.LA_ID, threshold.Cln_ID).FFClinicID
